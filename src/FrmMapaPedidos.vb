@@ -75,7 +75,7 @@ Public Class FrmMapaPedidos
                 CriarTXT(sTitulo & "_1", "", 1, sTexto1)
                 ' The "_1" suffix gives the upper bound its own text box and button name, so it
                 ' can be filled independently of the lower bound.
-                If sLista1 <> "" Then CriarBotao(sTitulo & "_1", 1, sLista)
+                If sLista1 <> "" Then CriarBotao(sTitulo & "_1", 1, sLista1)
             Case TipoCampo.Data
                 CriarLabel(sTitulo, sNome)
                 CriarData(sTitulo, sNome, 0, sTexto)

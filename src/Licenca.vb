@@ -10,9 +10,10 @@ Public Class Licenca
 
 #Region "Variaveis Públicas"
     ''' <summary>
-    ''' Every database call in this class connects with this string.
+    ''' Every database call in this class connects with this string; the environment variable
+    ''' GERAL_LICENCA_LIGACAO, where set, gives it instead.
     ''' </summary>
-    Private Const Lig = "Data Source=203.0.113.10;Initial Catalog=isiLic;Persist Security Info=True;User ID=sa;Password=<password>"
+    Private Shared ReadOnly Lig As String = If(Environment.GetEnvironmentVariable("GERAL_LICENCA_LIGACAO"), "Data Source=203.0.113.10;Initial Catalog=isiLic;Persist Security Info=True;User ID=sa;Password=<password>")
 
     Private myCliente As String
     Private myCodigoAplicacao As Integer

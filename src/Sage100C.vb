@@ -52,6 +52,13 @@ Public Class Sage100C
         End If
     End Sub
 
+    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
+        EscolheDirectoria.ShowNewFolderButton = False
+        If EscolheDirectoria.ShowDialog() = Windows.Forms.DialogResult.OK Then
+            tb_Log.Text = EscolheDirectoria.SelectedPath
+        End If
+    End Sub
+
     Private Sub bt_Sair_Click(sender As Object, e As EventArgs) Handles bt_Sair.Click
         Me.Close()
     End Sub

@@ -84,7 +84,6 @@ Public Class Sistema
             ' running version overwrites the stored one.
             If sVersao > FormataVersao(Rotinas.transformaEmString(dt_Resultado.Rows(0).Item("versaoEXE"))) Then
                 dt_Resultado.Rows(0).Item("versaoEXE") = sVersao
-                dt_Resultado.AcceptChanges()
                 'Grava
                 objSQL.DataTable_Set(dt_Resultado, sSQL)
             ElseIf FormataVersao(Rotinas.transformaEmString(dt_Resultado.Rows(0).Item("versaoEXE"))) > sVersao Then
