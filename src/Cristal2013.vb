@@ -507,11 +507,12 @@ Public Class Cristal2013
                     For Each ctrl As Object In frmMapa.Controls
                         If TypeName(ctrl) = "DateTimePicker" Then
                             If ctrl.Name = "dt_" & parameterField.Name Then
-                                ' The control text is converted implicitly to DateTime. dData
+                                ' The picker's date, without the time (under Mono its Text is
+                                ' always empty, so the text can't be converted). dData
                                 ' is declared outside the loop, so when no picker matches, the
                                 ' parameter gets today's date or the date read for an earlier
                                 ' parameter.
-                                dData = ctrl.text
+                                dData = ctrl.Value.Date
                                 Exit For
                             End If
                         End If
