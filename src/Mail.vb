@@ -87,9 +87,10 @@ Public Class Mail
 
             oMailClient.Host = myServidor
 
-            ' Without authentication, the current Windows user's credentials are sent.
+            ' Without authentication, the current Windows user's credentials are sent (set as
+            ' Credentials: Mono's SmtpClient refuses UseDefaultCredentials = True).
             If myAuth = False Then
-                oMailClient.UseDefaultCredentials = True
+                oMailClient.Credentials = CredentialCache.DefaultNetworkCredentials
             Else
                 oMailClient.UseDefaultCredentials = False
                 oMailClient.Credentials = New NetworkCredential(myUtilizador, myPassWord)
