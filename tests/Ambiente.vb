@@ -5,7 +5,7 @@
 Public Module Ambiente
     Public ReadOnly SqlServidor As String = "127.0.0.1," & If(Environment.GetEnvironmentVariable("GERAL_SQL_PORTA"), "14330")
     Public Const SqlUser As String = "sa"
-    Public ReadOnly SqlSenha As String = If(Environment.GetEnvironmentVariable("GERAL_SQL_SENHA"), "Geral#2026")
+    Public ReadOnly SqlSenha As String = If(Environment.GetEnvironmentVariable("GERAL_SQL_SENHA"), "Senha#2026")
     Public ReadOnly Exemplo As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../example")) & "/"
 
     Public Function Ligacao(baseDados As String) As String
