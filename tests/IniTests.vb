@@ -94,6 +94,16 @@ Public Class IniTests
         Using p As New Pessoa(P.Em(Of Sage100C)(Sub(frm)
                                                     visto = P.Le(frm, "tb_Percurso", "tb_Utilizador", "tb_Password")
                                                     P.Preenche(frm, "tb_Empresa", "E9", "tb_Password", "novo")
+                                                    P.Clicar(frm, "Button1")
+                                                End Sub),
+                              P.Quando(Function(d) d.Text = "Browse For Folder",
+                                       Sub(d)
+                                           Dim pastas = P.Todos(d).OfType(Of TreeView).First
+                                           pastas.SelectedNode = pastas.Nodes(0)
+                                           P.Clicar(d, "OK")
+                                       End Sub),
+                              P.Em(Of Sage100C)(Sub(frm)
+                                                    visto &= "," & P.Le(frm, "tb_Log")
                                                     P.Clicar(frm, "Confirmar")
                                                 End Sub),
                               P.Em(Of Sage100C)(Sub(frm)
@@ -103,9 +113,10 @@ Public Class IniTests
             Call New Sage100C With {.FicheiroIni = f}.ShowDialog()
             Call New Sage100C With {.FicheiroIni = f}.ShowDialog()
         End Using
-        Assert.Equal("C:\Sage,u,pw", visto)
         Dim c As New cl_Sage100c With {.FicheiroIni = f}
         c.Ler()
+        Assert.Equal("C:\Sage,u,pw," & c.PercursoLog, visto)
+        Assert.NotEqual("", c.PercursoLog)
         Assert.Equal("E9,novo", c.Empresa & "," & c.Password)
     End Sub
 End Class
