@@ -70,7 +70,7 @@ Public Class IniTests
     End Sub
 
     <Fact>
-    Public Sub J17_Mail_Configurar()
+    Public Sub J17_Mail_Configurar_Confirmar_e_Sair()
         Dim f = NovoIni("[eMail]" & vbLf & "Servidor=smtp1" & vbLf & "Password=" & New Base().Encripta("pw") & vbLf)
         Dim visto As String = ""
         Using p As New Pessoa(P.Em(Of frmMailConfig)(Sub(frm)
@@ -78,8 +78,14 @@ Public Class IniTests
                                                          P.Preenche(frm, "tb_Porta", "2525", "tb_De", "a@b.pt")
                                                          CType(P.Controlo(frm, "ck_Autenticacao"), CheckBox).Checked = True
                                                          P.Clicar(frm, "Confirmar")
+                                                     End Sub),
+                              P.Em(Of frmMailConfig)(Sub(frm)
+                                                         P.Preenche(frm, "tb_Porta", "25")
+                                                         P.Clicar(frm, "Sair")
                                                      End Sub))
-            Call New Mail With {.PercursoFicheiroConfiguracao = f}.Configurar()
+            Dim m As New Mail With {.PercursoFicheiroConfiguracao = f}
+            m.Configurar()
+            m.Configurar()
         End Using
         Assert.Equal("smtp1,pw", visto)
         Dim i As New ini With {.FicheiroIni = f}

@@ -38,13 +38,13 @@ Public Class ListaTests
         Dim frm As New FrmMapaPedidos With {.Conection = Ligacao("Exemplo")}
         frm.CriarCampos("01Loja", "n_Loja", FrmMapaPedidos.TipoCampo.tx_TextBox, "", "", "SELECT Loja AS mykey, Nome FROM Lojas", "")
         frm.CriarCampos("02Vazio", "n_Vazio", FrmMapaPedidos.TipoCampo.tx_TextBox, "x", "", "SELECT Loja AS mykey FROM Lojas WHERE Loja = 0", "")
-        frm.CriarCampos("04Cliente", "s_Cliente", FrmMapaPedidos.TipoCampo.tx_TextBoxRange, "", "", "SELECT Cliente AS mykey FROM Clientes",
+        frm.CriarCampos("04Cliente", "s_Cliente", FrmMapaPedidos.TipoCampo.tx_TextBoxRange, "", "", "SELECT Cliente AS mykey, Nome FROM Clientes",
                         "SELECT Cliente AS mykey, Nome FROM Clientes ORDER BY Cliente DESC")
         Dim colunas = ""
         Using p As New Pessoa(P.Em(Of FrmMapaPedidos)(Sub(f) P.Clicar(f, "bt_01Loja")),
                               Escolhe(1, visto:=Sub(f, g) colunas = String.Join(",", g.Columns.Cast(Of DataGridViewColumn).Where(Function(c) c.Visible).Select(Function(c) c.Name))),
                               P.Em(Of FrmMapaPedidos)(Sub(f) P.Clicar(f, "bt_04Cliente_1")),
-                              Escolhe(1),
+                              Escolhe(0),
                               P.Em(Of FrmMapaPedidos)(Sub(f) P.Clicar(f, "bt_02Vazio")),
                               Escolhe(-1, Keys.Escape),
                               P.Em(Of FrmMapaPedidos)(Sub(f) P.Clicar(f, "Sair")))
@@ -52,6 +52,6 @@ Public Class ListaTests
             Assert.True(p.Feito)
         End Using
         Assert.Equal("Nome", colunas)
-        Assert.Equal("7,,C002,", P.Le(frm, "tb_01Loja", "tb_04Cliente", "tb_04Cliente_1", "tb_02Vazio"))
+        Assert.Equal("7,,C003,", P.Le(frm, "tb_01Loja", "tb_04Cliente", "tb_04Cliente_1", "tb_02Vazio"))
     End Sub
 End Class
