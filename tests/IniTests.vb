@@ -3,7 +3,7 @@ Imports P = Geral.Tests.Pessoa
 
 Public Class IniTests
     Private Shared Function NovoIni(Optional texto As String = Nothing) As String
-        Dim f = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString & ".ini")
+        Dim f = Temporario(".ini")
         If texto IsNot Nothing Then File.WriteAllText(f, texto)
         Return f
     End Function
