@@ -178,7 +178,10 @@ Public Class Cristal2013
                 Return False
             End If
             RaiseEvent Mapa_Progresso("Ligar o mapa a base de dados")
-            If LigarMapa() = False Then Return False
+            If LigarMapa() = False Then
+                RaiseEvent Mapa_Termina(False)
+                Return False
+            End If
             RaiseEvent Mapa_Progresso("Ordenar parametros")
             OrdenarParametros()
             RaiseEvent Mapa_Progresso("Desenha janela")
@@ -692,7 +695,7 @@ Public Class Cristal2013
             Dim dlg As New SaveFileDialog
             dlg.AddExtension = True
             dlg.DefaultExt = ".xlsx"
-            dlg.Filter = "Ficheiro Excel|.xlxs"
+            dlg.Filter = "Ficheiro Excel|.xlsx"
             dlg.FilterIndex = 0
             dlg.RestoreDirectory = True
             ' Any exception here, including one from reading ReportTitle, returns False with

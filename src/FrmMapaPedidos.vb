@@ -71,7 +71,7 @@ Public Class FrmMapaPedidos
                 CriarLabel(sTitulo, sNome & " de ", 0)
                 CriarTXT(sTitulo, sNome, 0, sTexto)
                 If sLista <> "" Then CriarBotao(sTitulo, 0, sLista)
-                CriarLabel(sTitulo & "_1", " até ", 1)
+                CriarLabel(sTitulo & "_1", "  até ", 1)
                 CriarTXT(sTitulo & "_1", "", 1, sTexto1)
                 ' The "_1" suffix gives the upper bound its own text box and button name, so it
                 ' can be filled independently of the lower bound.

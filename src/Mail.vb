@@ -73,6 +73,9 @@ Public Class Mail
 
             myini = Nothing
         Catch ex As Exception
+            myNumeroErro = Err.Number
+            myErro = ex.Message
+            RaiseEvent Erro(myNumeroErro, myErro)
             MsgBox(ex.Message.ToString)
             Enviar = False
             Exit Function
@@ -119,6 +122,9 @@ Public Class Mail
             If sBcc.Trim > "" Then
                 mymsg.Bcc.Add(sBcc.ToString)
             End If
+            If myBcc.Trim > "" Then
+                mymsg.Bcc.Add(myBcc)
+            End If
 
             mymsg.Subject = sAssunto.ToString
             mymsg.IsBodyHtml = bHtml
@@ -128,6 +134,9 @@ Public Class Mail
             oMailClient.Send(mymsg)
             Enviar = True
         Catch ex As Exception
+            myNumeroErro = Err.Number
+            myErro = ex.Message
+            RaiseEvent Erro(myNumeroErro, myErro)
             MsgBox(ex.ToString)
             Enviar = False
         End Try

@@ -87,7 +87,7 @@ Public Class Sistema
                 'Grava
                 objSQL.DataTable_Set(dt_Resultado, sSQL)
             ElseIf FormataVersao(Rotinas.transformaEmString(dt_Resultado.Rows(0).Item("versaoEXE"))) > sVersao Then
-                MsgBox("A sua versão está desactualizada." & vbNewLine & "Deve fazer o upgrade para a versão " & sVersao, MsgBoxStyle.Exclamation, "Atenção")
+                MsgBox("A sua versão está desactualizada." & vbNewLine & "Deve fazer o upgrade para a versão " & FormataVersao(Rotinas.transformaEmString(dt_Resultado.Rows(0).Item("versaoEXE"))), MsgBoxStyle.Exclamation, "Atenção")
             End If
         End If
         Return True

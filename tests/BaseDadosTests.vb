@@ -46,7 +46,7 @@ Public Class BaseDadosTests
         Assert.Equal("0,1.02.003.0004", guardada())
         s.sistema(7, "1.10.0.0", ligacao)
         Assert.Equal("0,1.10.000.0000", guardada())
-        Using p As New Pessoa(P.Responde("A sua versão está desactualizada", "OK"))
+        Using p As New Pessoa(P.Responde("Deve fazer o upgrade para a versão 1.10.000.0000", "OK"))
             s.sistema(7, "1.2.3.4", ligacao)
             Assert.True(p.Feito)
         End Using

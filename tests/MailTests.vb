@@ -9,6 +9,7 @@ Public Class MailTests
         i.Escrever("eMail", "ssl", "0")
         i.Escrever("eMail", "Autenticacao", "0")
         i.Escrever("eMail", "De", de)
+        i.Escrever("eMail", "Bcc", "arquivo@exemplo.pt")
         Return f
     End Function
 
@@ -25,19 +26,24 @@ Public Class MailTests
         Dim pasta = Path.Combine(If(Environment.GetEnvironmentVariable("GERAL_MAILDIR"), "/tmp/maildir"), "new")
         Dim recebidas = Directory.GetFiles(pasta).Select(Function(f) File.ReadAllText(f)).Where(Function(t) t.Contains(assunto)).ToList
         Assert.Single(recebidas)
-        For Each parte In {"X-MailFrom: loja@exemplo.pt", "X-RcptTo: a@exemplo.pt, b@exemplo.pt, c@exemplo.pt, d@exemplo.pt", "Content-Type: text/html", "<p>Bom dia</p>"}
+        For Each parte In {"X-MailFrom: loja@exemplo.pt", "X-RcptTo: a@exemplo.pt, b@exemplo.pt, c@exemplo.pt, d@exemplo.pt, arquivo@exemplo.pt", "Content-Type: text/html", "<p>Bom dia</p>"}
             Assert.Contains(parte, recebidas(0))
         Next
     End Sub
 
     <Fact>
     Public Sub J16_Porta_invalida_e_De_vazio()
+        Dim erros As New List(Of String), caixas As New List(Of String)
         For Each m In {New Mail With {.PercursoFicheiroConfiguracao = IniMail("abc", "loja@exemplo.pt")},
                        New Mail With {.PercursoFicheiroConfiguracao = IniMail("2525", "")}}
+            AddHandler m.Erro, Sub(n, s) erros.Add(n & " " & s)
             Using p As New Pessoa()
                 Assert.False(m.Enviar("a@exemplo.pt", "", "", "x", "x", False))
-                Assert.Single(p.Mensagens)
+                caixas.Add(p.Mensagens.Single)
             End Using
         Next
+        ' Erro carries the error's number and message: the bad port's is a conversion error (13).
+        Assert.Equal("13 " & caixas(0), erros(0))
+        Assert.Contains(erros(1).Substring(erros(1).IndexOf(" ") + 1), caixas(1))
     End Sub
 End Class

@@ -79,7 +79,12 @@ Public Class MapasTests
         Using p As New Pessoa(P.Responde("O mapa indicado não existe", "OK"), P.Responde("Não foi possivel ligar o mapa a base de dados !", "OK"),
                               P.Em(Of FrmMapaPedidos)(Sub(f) P.Clicar(f, "Sair")))
             Assert.False(NovoMapa("Falta.rpt").ExecutaMapa())
-            Assert.False(New Cristal2013 With {.PercursoMapa = Exemplo, .NomeDoMapa = "Vendas.rpt"}.ExecutaMapa())
+            Dim semServidor As New Cristal2013 With {.PercursoMapa = Exemplo, .NomeDoMapa = "Vendas.rpt"}
+            Dim eventos As New List(Of String)
+            AddHandler semServidor.Mapa_Termina, Sub(b) eventos.Add("Termina " & b)
+            Assert.False(semServidor.ExecutaMapa())
+            Assert.False(semServidor.ExtraiMapa())
+            Assert.Equal({"Termina False"}, eventos)
             Dim c = NovoMapa()
             c.ParametrosLIvres.AddRange({"", "", "", "", "", "PT"})
             Assert.False(c.ExtraiMapa())
