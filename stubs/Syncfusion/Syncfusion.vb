@@ -62,6 +62,28 @@ Namespace Syncfusion.Windows.Forms.Grid.Grouping
             MyBase.OnDataBindingComplete(e)
             TableDescriptor.VisibleColumns.Aplicar()
         End Sub
+
+        ' DataGridView makes the first row current when it binds (again when its handle is created):
+        ' that is undone, so that no row is current until a person picks one.
+        Protected Overrides Sub OnDataSourceChanged(ByVal e As EventArgs)
+            MyBase.OnDataSourceChanged(e)
+            CurrentCell = Nothing
+        End Sub
+
+        Protected Overrides Sub OnHandleCreated(ByVal e As EventArgs)
+            MyBase.OnHandleCreated(e)
+            CurrentCell = Nothing
+        End Sub
+
+        ''' <summary>With no row current, an arrow key makes the first row current.</summary>
+        Protected Overrides Sub OnKeyDown(ByVal e As KeyEventArgs)
+            If CurrentCell Is Nothing AndAlso RowCount > 0 AndAlso (e.KeyCode = Keys.Down OrElse e.KeyCode = Keys.Up) Then
+                CurrentCell = Rows(0).Cells.Cast(Of DataGridViewCell).First(Function(c) c.Visible)
+                e.Handled = True
+                Return
+            End If
+            MyBase.OnKeyDown(e)
+        End Sub
     End Class
 
     Public Class GridTableDescriptor
