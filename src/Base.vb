@@ -74,6 +74,8 @@ Public Class Base
             Return sVal
         ElseIf sNIF.Length <> 9 Then
             Return sVal
+        ElseIf Not sNIF Like "#########" Then
+            Return sVal
         ElseIf InStr("1235689", Left(sNIF.ToString, 1)) = 0 Then
             Return sVal
         End If
@@ -133,6 +135,7 @@ Public Class Base
         Dim NovaLigacao As frmSql
         NovaLigacao = New frmSql
         NovaLigacao.ShowDialog()
+        If NovaLigacao.Saida = -1 Then Return False
         Try
             Dim Ini As New ini
             Ini.FicheiroIni = sFicheiroIni

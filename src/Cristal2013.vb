@@ -248,8 +248,8 @@ Public Class Cristal2013
     End Function
     ''' <summary>
     ''' Fills every parameter of the loaded template without asking the user, using the
-    ''' free-parameter list, the Parametros table or fixed values. It always returns True, even
-    ''' after an exception has been shown.
+    ''' free-parameter list, the Parametros table or fixed values. It returns False after an
+    ''' exception has been shown.
     ''' </summary>
     Private Function AtribuirParametros() As Boolean
         Dim I As Integer = 0
@@ -316,6 +316,7 @@ Public Class Cristal2013
             Next
         Catch ex As Exception
             MsgBox(ex.Message.ToString)
+            Return False
         End Try
         Return True
     End Function
@@ -695,12 +696,11 @@ Public Class Cristal2013
             Dim dlg As New SaveFileDialog
             dlg.AddExtension = True
             dlg.DefaultExt = ".xlsx"
-            dlg.Filter = "Ficheiro Excel|.xlsx"
+            dlg.Filter = "Ficheiro Excel|*.xlsx"
             dlg.FilterIndex = 0
             dlg.RestoreDirectory = True
-            ' Any exception here, including one from reading ReportTitle, returns False with
-            ' no message.
-            dlg.FileName = myMapa.SummaryInfo.ReportTitle.ToString & ".xlsx"
+            ' A report with no title gives just the extension.
+            dlg.FileName = myMapa.SummaryInfo.ReportTitle & ".xlsx"
 
             If dlg.ShowDialog = Windows.Forms.DialogResult.OK Then
 
@@ -712,6 +712,7 @@ Public Class Cristal2013
             End If
             Return False
         Catch ex As Exception
+            MsgBox("Erro ao exportar o mapa !" & vbCrLf & ex.Message.ToString, MsgBoxStyle.Critical, "Erro")
             Return False
         End Try
 
@@ -725,10 +726,10 @@ Public Class Cristal2013
             Dim dlg As New SaveFileDialog
             dlg.AddExtension = True
             dlg.DefaultExt = ".PDF"
-            dlg.Filter = "Ficheiro PDF|.PDF"
+            dlg.Filter = "Ficheiro PDF|*.PDF"
             dlg.FilterIndex = 0
             dlg.RestoreDirectory = True
-            dlg.FileName = myMapa.SummaryInfo.ReportTitle.ToString & ".pdf"
+            dlg.FileName = myMapa.SummaryInfo.ReportTitle & ".pdf"
 
 
             If dlg.ShowDialog = Windows.Forms.DialogResult.OK Then
@@ -750,7 +751,7 @@ Public Class Cristal2013
 
         Try
             Dim myPrintDialog As PrintDialog = New PrintDialog
-            myPrintDialog.ShowDialog()
+            If myPrintDialog.ShowDialog() <> Windows.Forms.DialogResult.OK Then Return False
             Dim myPrinterSettings1 As New System.Drawing.Printing.PrinterSettings
             Dim myPageSettings As New System.Drawing.Printing.PageSettings
             myPrinterSettings1.PrinterName = myPrintDialog.PrinterSettings.PrinterName
@@ -771,10 +772,10 @@ Public Class Cristal2013
             Dim myDialog As New SaveFileDialog()
             myDialog.AddExtension = True
             myDialog.DefaultExt = ".docx"
-            myDialog.Filter = "Ficheiro Word|.docx"
+            myDialog.Filter = "Ficheiro Word|*.docx"
             myDialog.FilterIndex = 0
             myDialog.RestoreDirectory = True
-            myDialog.FileName = myMapa.SummaryInfo.ReportTitle.ToString & ".docx"
+            myDialog.FileName = myMapa.SummaryInfo.ReportTitle & ".docx"
             If myDialog.ShowDialog = Windows.Forms.DialogResult.OK Then
                 ' Debug.Print only produces output in a debug build. The two calls time the
                 ' export.

@@ -101,7 +101,7 @@ Public Class Sistema
             FormataVersao = ""
         Else
             sVersoes = Split(sVersao, ".")
-            FormataVersao = sVersoes(0) & "." & Format(Val(sVersoes(1)), "00") & "." & Format(Val(sVersoes(2)), "000") & "." & Format(Val(sVersoes(3)), "0000")
+            FormataVersao = Format(Val(sVersoes(0)), "00") & "." & Format(Val(sVersoes(1)), "00") & "." & Format(Val(sVersoes(2)), "000") & "." & Format(Val(sVersoes(3)), "0000")
 
         End If
     End Function

@@ -43,14 +43,17 @@ Public Class BaseDadosTests
         Dim guardada = Function() String.Join(",", ad.DataTable_Get("SELECT VersaoCatalogo, versaoEXE FROM isi_sistema WHERE Numero = 7").Rows(0).ItemArray)
         Dim s As New Sistema
         Assert.True(s.sistema(7, "1.2.3.4", ligacao))
-        Assert.Equal("0,1.02.003.0004", guardada())
+        Assert.Equal("0,01.02.003.0004", guardada())
         s.sistema(7, "1.10.0.0", ligacao)
-        Assert.Equal("0,1.10.000.0000", guardada())
-        Using p As New Pessoa(P.Responde("Deve fazer o upgrade para a versão 1.10.000.0000", "OK"))
-            s.sistema(7, "1.2.3.4", ligacao)
+        Assert.Equal("0,01.10.000.0000", guardada())
+        Using p As New Pessoa(P.Responde("Deve fazer o upgrade para a versão 10.00.000.0000", "OK"))
+            s.sistema(7, "9.0.0.0", ligacao)
+            s.sistema(7, "10.0.0.0", ligacao)
+            Assert.Equal("0,10.00.000.0000", guardada())
+            s.sistema(7, "9.2.3.4", ligacao)
             Assert.True(p.Feito)
         End Using
-        Assert.Equal("0,1.10.000.0000", guardada())
+        Assert.Equal("0,10.00.000.0000", guardada())
     End Sub
 
     <Fact>

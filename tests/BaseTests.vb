@@ -14,6 +14,7 @@ Public Class BaseTests
         Assert.False(Base.VerificaNIF("12345678"))
         Assert.False(Base.VerificaNIF(""))
         Assert.False(Base.VerificaNIF("423456784"))
+        Assert.False(Base.VerificaNIF("12345678A"))
     End Sub
 
     <Fact>

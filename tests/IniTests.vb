@@ -35,6 +35,11 @@ Public Class IniTests
         Assert.Equal("127.0.0.1,1433", i.Ler("SQL", "Servidor"))
         Assert.Equal(New Base().Encripta("Segredo"), i.Ler("SQL", "Password"))
         Assert.Equal("Data Source=127.0.0.1,1433;Initial Catalog=Empresa1;Persist security info=True; Application Name=Geral;User ID=sa;Password=Segredo", New Base().ConnectionString_Get(f))
+        Dim antes = File.ReadAllText(f)
+        Using p As New Pessoa(P.Em(Of frmSql)(Sub(frm) P.Clicar(frm, "Sair")))
+            Assert.False(New Base().Ligacaodados_Criar(f))
+        End Using
+        Assert.Equal(antes, File.ReadAllText(f))
     End Sub
 
     Private Shared Function IniSql() As String

@@ -77,7 +77,7 @@ Public Class MapasTests
     <Fact>
     Public Sub J9_J10_sem_mapa_sem_ligacao_e_Sair()
         Using p As New Pessoa(P.Responde("O mapa indicado não existe", "OK"), P.Responde("Não foi possivel ligar o mapa a base de dados !", "OK"),
-                              P.Em(Of FrmMapaPedidos)(Sub(f) P.Clicar(f, "Sair")))
+                              P.Em(Of FrmMapaPedidos)(Sub(f) P.Clicar(f, "Sair")), P.Responde("Print", "Cancel"))
             Assert.False(NovoMapa("Falta.rpt").ExecutaMapa())
             Dim semServidor As New Cristal2013 With {.PercursoMapa = Exemplo, .NomeDoMapa = "Vendas.rpt"}
             Dim eventos As New List(Of String)
@@ -88,8 +88,33 @@ Public Class MapasTests
             Dim c = NovoMapa()
             c.ParametrosLIvres.AddRange({"", "", "", "", "", "PT"})
             Assert.False(c.ExtraiMapa())
+            Dim inicio = Impresso()
+            c = NovoMapa()
+            c.Destino = Cristal2013.TipoDestino.Impressora
+            c.ParametrosLIvres.AddRange({"", "42"})
+            Assert.False(c.ExecutaMapa())
+            Assert.Equal(inicio, Impresso())
+            ' No free parameters: 01Loja can't be filled.
+            c = NovoMapa()
+            c.Destino = Cristal2013.TipoDestino.Ecran
+            Assert.False(c.ExecutaMapa())
             Assert.True(p.Feito)
         End Using
+    End Sub
+
+    <Theory>
+    <InlineData("Pdf")>
+    <InlineData("Excell")>
+    <InlineData("Word")>
+    Public Sub J9_mapa_sem_titulo_exporta(destino As String)
+        Dim pasta = Temporario("/")
+        Directory.CreateDirectory(pasta)
+        File.WriteAllLines(pasta & "Vendas.rpt", File.ReadAllLines(Exemplo & "Vendas.rpt").Where(Function(l) Not l.StartsWith("Titulo=")))
+        Dim c = NovoMapa()
+        c.PercursoMapa = pasta
+        c.Destino = [Enum].Parse(GetType(Cristal2013.TipoDestino), destino)
+        c.ParametrosLIvres.AddRange({"", "42"})
+        Assert.Contains("01Loja: 42", Corre(AddressOf c.ExecutaMapa, destino))
     End Sub
 
     <Theory>
