@@ -13,7 +13,7 @@ Public Class BaseDadosTests
     End Function
 
     <Fact>
-    Public Sub J6_LigacaoBaseDados()
+    Public Sub LigacaoBaseDados()
         Dim cs = "", s = "", u = "", pw = "", db = ""
         Assert.True(New Base().LigacaoBaseDados(cs, s, u, pw, db, IniSql(Temporario(".ini"), SqlServidor, SqlSenha)))
         Assert.Equal(String.Join(",", SqlServidor, SqlUser, SqlSenha, "Teste"), String.Join(",", s, u, pw, db))
@@ -28,7 +28,7 @@ Public Class BaseDadosTests
     End Sub
 
     <Fact>
-    Public Sub J6_senha_errada_sem_servidor_e_chave_vazia()
+    Public Sub LigacaoBaseDados_senha_errada_sem_servidor_e_chave_vazia()
         Dim cs = "", s = "", u = "", pw = "", db = ""
         Assert.False(New Base().LigacaoBaseDados(cs, s, u, pw, db, IniSql(Temporario(".ini"), SqlServidor, "errada")))
         Assert.False(New Base().LigacaoBaseDados(cs, s, u, pw, db, IniSql(Temporario(".ini"), "127.0.0.1,1", SqlSenha)))
@@ -37,7 +37,7 @@ Public Class BaseDadosTests
     End Sub
 
     <Fact>
-    Public Sub J19_sistema_regista_a_versao()
+    Public Sub sistema_regista_a_versao()
         Dim ligacao = Ambiente.Ligacao("Sistema" & Guid.NewGuid.ToString("N"))
         Dim ad As New AcessoDados With {.ConectionString = ligacao}
         Dim guardada = Function() String.Join(",", ad.DataTable_Get("SELECT VersaoCatalogo, versaoEXE FROM isi_sistema WHERE Numero = 7").Rows(0).ItemArray)

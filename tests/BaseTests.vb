@@ -2,13 +2,13 @@ Public Class BaseTests
     Private ReadOnly Base As New Geral.Base
 
     <Fact>
-    Public Sub J1_Encripta_e_Desencripta()
+    Public Sub Encripta_e_Desencripta()
         Assert.Equal("nop", Base.Encripta("abc"))
         Assert.Equal("Senha#1", Base.Desencripta(Base.Encripta("Senha#1")))
     End Sub
 
     <Fact>
-    Public Sub J2_VerificaNIF()
+    Public Sub VerificaNIF()
         Assert.True(Base.VerificaNIF("123456789"))
         Assert.False(Base.VerificaNIF("123456788"))
         Assert.False(Base.VerificaNIF("12345678"))
@@ -18,7 +18,7 @@ Public Class BaseTests
     End Sub
 
     <Fact>
-    Public Sub J7_Directoria_Criar()
+    Public Sub Directoria_Criar()
         Dim pasta = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString)
         Assert.True(Base.Directoria_Criar(pasta))
         Assert.True(Directory.Exists(pasta))
@@ -28,7 +28,7 @@ Public Class BaseTests
     End Sub
 
     <Fact>
-    Public Sub J15_Log_escrever()
+    Public Sub Log_escrever()
         Dim pasta = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString)
         Directory.CreateDirectory(pasta)
         Dim log As New Geral.Log_file

@@ -23,7 +23,7 @@ Public Class IniTests
     End Sub
 
     <Fact>
-    Public Sub J4_Ligacaodados_Criar_e_J3_ConnectionString_Get()
+    Public Sub Ligacaodados_Criar_e_ConnectionString_Get()
         Dim f = NovoIni()
         Using p As New Pessoa(P.Em(Of frmSql)(Sub(frm)
                                                   P.Preenche(frm, "cb_Servidor", "127.0.0.1,1433", "cb_BaseDeDados", "Empresa1", "campo_username", "sa", "campo_password", "Segredo")
@@ -47,7 +47,7 @@ Public Class IniTests
     End Function
 
     <Fact>
-    Public Sub J5_Connection_Show_Confirmar()
+    Public Sub Connection_Show_Confirmar()
         Dim f = IniSql()
         Dim visto As String = ""
         Using p As New Pessoa(P.Em(Of frmSql)(Sub(frm)
@@ -62,7 +62,7 @@ Public Class IniTests
     End Sub
 
     <Fact>
-    Public Sub J5_Connection_Show_Sair_deixa_o_ficheiro()
+    Public Sub Connection_Show_Sair_deixa_o_ficheiro()
         Dim f = IniSql()
         Dim antes = File.ReadAllText(f)
         Using p As New Pessoa(P.Em(Of frmSql)(Sub(frm)
@@ -75,7 +75,7 @@ Public Class IniTests
     End Sub
 
     <Fact>
-    Public Sub J17_Mail_Configurar_Confirmar_e_Sair()
+    Public Sub Mail_Configurar_Confirmar_e_Sair()
         Dim f = NovoIni("[eMail]" & vbLf & "Servidor=smtp1" & vbLf & "Password=" & New Base().Encripta("pw") & vbLf)
         Dim visto As String = ""
         Using p As New Pessoa(P.Em(Of frmMailConfig)(Sub(frm)
@@ -99,7 +99,7 @@ Public Class IniTests
     End Sub
 
     <Fact>
-    Public Sub J18_Sage100C_Confirmar_e_Sair()
+    Public Sub Sage100C_Confirmar_e_Sair()
         Dim f = NovoIni("[Api 100C]" & vbLf & "PercWindows=C:\Sage" & vbLf & "Login=u" & vbLf & "Password=" & New Base().Encripta("pw") & vbLf)
         Dim visto As String = ""
         Using p As New Pessoa(P.Em(Of Sage100C)(Sub(frm)

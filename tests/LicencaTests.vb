@@ -8,7 +8,7 @@ Public Class LicencaTests
     End Sub
 
     <Fact>
-    Public Sub J13_VerificaLicenca_pede_a_senha_e_recusa()
+    Public Sub VerificaLicenca_pede_a_senha_e_recusa()
         Dim ad As New AcessoDados With {.ConectionString = Ligacao("isiLic")}
         Dim antes = ad.DataTable_Get("SELECT * FROM isi_Acesso").Rows.Count
         Dim l As New Licenca With {.Aplicacao = 5, .VersaoApp = "2.1.0.0"}
@@ -24,7 +24,7 @@ Public Class LicencaTests
     End Sub
 
     <Fact>
-    Public Sub J14_Info_nao_encontra_a_licenca()
+    Public Sub Info_nao_encontra_a_licenca()
         Dim l As New Licenca With {.Aplicacao = 5, .VersaoApp = "2.1.0.0"}
         Using p As New Pessoa(P.Escreve("Licenciamento", "uma senha"))
             l.VerificaLicenca()

@@ -24,7 +24,7 @@ Public Class ListaTests
     End Sub
 
     <Fact>
-    Public Sub J12_Lista_Mostra()
+    Public Sub Lista_Mostra()
         Dim dt As New DataTable
         dt.Columns.Add("Codigo")
         dt.Columns.Add("Nome")
@@ -43,7 +43,7 @@ Public Class ListaTests
     End Sub
 
     <Fact>
-    Public Sub J11_ClickBotoes_copia_mykey()
+    Public Sub ClickBotoes_copia_mykey()
         Dim frm As New FrmMapaPedidos With {.Conection = Ligacao("Exemplo")}
         frm.CriarCampos("01Loja", "n_Loja", FrmMapaPedidos.TipoCampo.tx_TextBox, "", "", "SELECT Loja AS mykey, Nome FROM Lojas", "")
         frm.CriarCampos("02Loja", "n_Loja", FrmMapaPedidos.TipoCampo.tx_TextBox, "XYZ", "", "SELECT Loja AS mykey FROM Lojas", "")

@@ -14,7 +14,7 @@ Public Class MailTests
     End Function
 
     <Fact>
-    Public Sub J16_Enviar()
+    Public Sub Enviar()
         Dim m As New Mail With {.PercursoFicheiroConfiguracao = IniMail(If(Environment.GetEnvironmentVariable("GERAL_SMTP_PORTA"), "2525"), "loja@exemplo.pt")}
         Dim passos As New List(Of String)
         AddHandler m.Progresso, Sub(s) passos.Add(s)
@@ -32,7 +32,7 @@ Public Class MailTests
     End Sub
 
     <Fact>
-    Public Sub J16_Porta_invalida_e_De_vazio()
+    Public Sub Enviar_porta_invalida_e_De_vazio()
         Dim erros As New List(Of String), caixas As New List(Of String)
         For Each m In {New Mail With {.PercursoFicheiroConfiguracao = IniMail("abc", "loja@exemplo.pt")},
                        New Mail With {.PercursoFicheiroConfiguracao = IniMail("2525", "")}}

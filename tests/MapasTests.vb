@@ -41,7 +41,7 @@ Public Class MapasTests
     End Function
 
     <Fact>
-    Public Sub J8_Cristal_ExtraiMapa_imprime()
+    Public Sub Cristal_ExtraiMapa_imprime()
         Dim c As New Cristal With {.NomeDoMapa = Exemplo & "Vendas.rpt", .SqlServidor = "SERVIDOR", .SqlUser = "u", .SqlPassword = "p"}
         Dim inicio = Impresso()
         Using p As New Pessoa()
@@ -62,7 +62,7 @@ Public Class MapasTests
     <InlineData("Impressora")>
     <InlineData("Ecran")>
     <InlineData("Pedir")>
-    Public Sub J9_ExecutaMapa(destino As String)
+    Public Sub ExecutaMapa(destino As String)
         Dim c = NovoMapa()
         c.Destino = [Enum].Parse(GetType(Cristal2013.TipoDestino), destino)
         c.ParametrosLIvres.AddRange({"", "42"})
@@ -75,7 +75,7 @@ Public Class MapasTests
     End Sub
 
     <Fact>
-    Public Sub J9_J10_sem_mapa_sem_ligacao_e_Sair()
+    Public Sub ExecutaMapa_e_ExtraiMapa_sem_mapa_sem_ligacao_e_Sair()
         Using p As New Pessoa(P.Responde("O mapa indicado não existe", "OK"), P.Responde("Não foi possivel ligar o mapa a base de dados !", "OK"),
                               P.Em(Of FrmMapaPedidos)(Sub(f) P.Clicar(f, "Sair")), P.Responde("Print", "Cancel"))
             Assert.False(NovoMapa("Falta.rpt").ExecutaMapa())
@@ -106,7 +106,7 @@ Public Class MapasTests
     <InlineData("Pdf")>
     <InlineData("Excell")>
     <InlineData("Word")>
-    Public Sub J9_mapa_sem_titulo_exporta(destino As String)
+    Public Sub ExecutaMapa_mapa_sem_titulo_exporta(destino As String)
         Dim pasta = Temporario("/")
         Directory.CreateDirectory(pasta)
         File.WriteAllLines(pasta & "Vendas.rpt", File.ReadAllLines(Exemplo & "Vendas.rpt").Where(Function(l) Not l.StartsWith("Titulo=")))
@@ -123,7 +123,7 @@ Public Class MapasTests
     <InlineData("Word")>
     <InlineData("Impressora")>
     <InlineData("Ecran")>
-    Public Sub J10_ExtraiMapa_pedido(botao As String)
+    Public Sub ExtraiMapa_pedido(botao As String)
         Dim c = NovoMapa()
         c.ParametrosLIvres.AddRange({"", "", "", "", "", "PT"})
         Dim eventos As New List(Of String)
