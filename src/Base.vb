@@ -28,7 +28,7 @@ Public Class Base
                 myOutput = myOutput + strEtapa
             Next
         Catch ex As Exception
-            MsgBox(ex.Message.ToString, MsgBoxStyle.Critical, "Encripta")
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "Encripta")
         End Try
 
         Return myOutput
@@ -55,7 +55,7 @@ Public Class Base
                 Encripta = Encripta + Valor
             Next
         Catch ex As Exception
-            MsgBox(ex.Message.ToString, MsgBoxStyle.Critical, "Desencripta")
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "Desencripta")
         End Try
     End Function
     Public Function VerificaNIF(ByVal sNIF As String) As Boolean
@@ -76,13 +76,13 @@ Public Class Base
             Return sVal
         ElseIf Not sNIF Like "#########" Then
             Return sVal
-        ElseIf InStr("1235689", Left(sNIF.ToString, 1)) = 0 Then
+        ElseIf InStr("1235689", Left(sNIF, 1)) = 0 Then
             Return sVal
         End If
 
         indice = 1
         Do Until indice = 9
-            iT = iT + (Val(Mid(sNIF.ToString, indice, 1)) * (10 - indice))
+            iT = iT + (Val(Mid(sNIF, indice, 1)) * (10 - indice))
             indice += 1
         Loop
         iT = iT Mod 11
@@ -92,7 +92,7 @@ Public Class Base
             Case Else
                 iT = 11 - iT
         End Select
-        sDig = CDbl(Right(sNIF.ToString, 1))
+        sDig = CInt(Right(sNIF, 1))
         Select Case iT
             Case sDig
                 sVal = True
@@ -122,7 +122,7 @@ Public Class Base
         sPassword = Setup.Ler("SQL", "Password")
         sPassword = Desencripta(sPassword)
 
-        Return "Data Source=" & sServidor.ToString _
+        Return "Data Source=" & sServidor _
                 & ";Initial Catalog=" & sEmpresa.Trim _
                 & ";Persist security info=True; Application Name=" & My.Application.Info.ProductName _
                 & ";User ID=" & sUser.Trim & ";Password=" & sPassword.Trim
@@ -139,10 +139,10 @@ Public Class Base
         Try
             Dim Ini As New ini
             Ini.FicheiroIni = sFicheiroIni
-            Ini.Escrever("SQL", "Servidor", NovaLigacao.cb_Servidor.Text.ToString)
-            Ini.Escrever("SQL", "Empresa", NovaLigacao.cb_BaseDeDados.Text.ToString)
-            Ini.Escrever("SQL", "Username", NovaLigacao.campo_username.Text.ToString)
-            Ini.Escrever("SQL", "Password", Encripta(NovaLigacao.campo_password.Text.ToString))
+            Ini.Escrever("SQL", "Servidor", NovaLigacao.cb_Servidor.Text)
+            Ini.Escrever("SQL", "Empresa", NovaLigacao.cb_BaseDeDados.Text)
+            Ini.Escrever("SQL", "Username", NovaLigacao.campo_username.Text)
+            Ini.Escrever("SQL", "Password", Encripta(NovaLigacao.campo_password.Text))
             NovaLigacao = Nothing
             Return True
         Catch ex As Exception

@@ -48,7 +48,7 @@ Public Class Cristal
         Dim lParametro As ParameterField
 
         For Each lParametro In myMapa.ParameterFields
-            MsgBox("Nome =" & lParametro.Name.ToString & vbCrLf & "PromptText=" & lParametro.PromptText.ToString)
+            MsgBox("Nome =" & lParametro.Name & vbCrLf & "PromptText=" & lParametro.PromptText)
             lParametro.CurrentValues.AddValue("123456789")
 
         Next lParametro

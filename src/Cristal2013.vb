@@ -160,7 +160,7 @@ Public Class Cristal2013
                     Return False
             End Select
         Catch ex As Exception
-            MsgBox(ex.Message.ToString, MsgBoxStyle.Critical, "Rotina ExecutaMapa")
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "Rotina ExecutaMapa")
             Return False
         End Try
     End Function
@@ -240,8 +240,8 @@ Public Class Cristal2013
                     Return False
             End Select
         Catch ex As Exception
-            MsgBox(ex.Message.ToString)
-            RaiseEvent Mapa_Progresso(ex.Message.ToString)
+            MsgBox(ex.Message)
+            RaiseEvent Mapa_Progresso(ex.Message)
             RaiseEvent Mapa_Termina(False)
             Return False
         End Try
@@ -315,7 +315,7 @@ Public Class Cristal2013
                 End Select
             Next
         Catch ex As Exception
-            MsgBox(ex.Message.ToString)
+            MsgBox(ex.Message)
             Return False
         End Try
         Return True
@@ -349,7 +349,7 @@ Public Class Cristal2013
                     If dt.Rows.Count = 0 Then Return "" Else Return dt.Rows(0).Item(0)
             End Select
         Catch ex As Exception
-            MsgBox(ex.Message.ToString & vbCrLf & "Função: CalculaValorPorDefeito")
+            MsgBox(ex.Message & vbCrLf & "Função: CalculaValorPorDefeito")
             Return ""
         End Try
 
@@ -367,7 +367,7 @@ Public Class Cristal2013
         If myMapa.SummaryInfo.ReportTitle Is Nothing Then
             frmMapa.Text = ""
         Else
-            frmMapa.Text = myMapa.SummaryInfo.ReportTitle.ToString
+            frmMapa.Text = myMapa.SummaryInfo.ReportTitle
         End If
         Dim dData As DateTime
         dData = Now.Date
@@ -404,10 +404,10 @@ Public Class Cristal2013
                 Case ParameterValueKind.NumberParameter
                     sValorPorDefeito = CalculaValorPorDefeito(oIni.Ler(parameterField.Name, "ValorPorDefeito"))
                     sLista = oIni.Ler(parameterField.Name, "Lista")
-                    frmMapa.CriarCampos(myParametros(I), parameterField.PromptText.ToString, FrmMapaPedidos.TipoCampo.tx_TextBox, sValorPorDefeito, "", sLista, "")
+                    frmMapa.CriarCampos(myParametros(I), parameterField.PromptText, FrmMapaPedidos.TipoCampo.tx_TextBox, sValorPorDefeito, "", sLista, "")
                 Case ParameterValueKind.DateParameter
                     sValorPorDefeito = CalculaValorPorDefeito(oIni.Ler(parameterField.Name, "ValorPorDefeito"))
-                    frmMapa.CriarCampos(myParametros(I), parameterField.PromptText.ToString, FrmMapaPedidos.TipoCampo.Data, sValorPorDefeito, "", "", "")
+                    frmMapa.CriarCampos(myParametros(I), parameterField.PromptText, FrmMapaPedidos.TipoCampo.Data, sValorPorDefeito, "", "", "")
                 Case ParameterValueKind.StringParameter
                     If parameterField.PromptingType = DiscreteOrRangeKind.RangeValue Then
                         ' A string range that allows multiple values gets no control here and
@@ -417,7 +417,7 @@ Public Class Cristal2013
                             sValorPorDefeitoAte = CalculaValorPorDefeito(oIni.Ler(parameterField.Name, "ValorPorDefeito1"))
                             sLista = oIni.Ler(parameterField.Name, "Lista")
                             sLista1 = oIni.Ler(parameterField.Name, "Lista1")
-                            frmMapa.CriarCampos(myParametros(I), parameterField.PromptText.ToString, FrmMapaPedidos.TipoCampo.tx_TextBoxRange, sValorPorDefeito, sValorPorDefeitoAte, sLista, sLista1)
+                            frmMapa.CriarCampos(myParametros(I), parameterField.PromptText, FrmMapaPedidos.TipoCampo.tx_TextBoxRange, sValorPorDefeito, sValorPorDefeitoAte, sLista, sLista1)
                         End If
                     Else
                         If parameterField.EnableAllowMultipleValue = False Then
@@ -430,7 +430,7 @@ Public Class Cristal2013
                                 sLista = oIni.Ler(parameterField.Name, "Lista")
                                 Dim myList As New List(Of String)
 
-                                If sLista.ToString = "" Then
+                                If sLista = "" Then
                                     For Each dv As ParameterDiscreteValue In parameterField.DefaultValues
                                         myList.Add(dv.Value)
                                     Next
@@ -440,14 +440,14 @@ Public Class Cristal2013
                                     ' entry replaces @PL@ in the Lista text.
                                     myList = ListaDeValoresPorDefeito(sLista, ParametrosLIvres(iNordem).ToString)
                                 End If
-                                frmMapa.CriarLabel(myParametros(I), parameterField.PromptText.ToString, 0)
-                                frmMapa.CriarCombo(myParametros(I), parameterField.PromptText.ToString, myList)
+                                frmMapa.CriarLabel(myParametros(I), parameterField.PromptText, 0)
+                                frmMapa.CriarCombo(myParametros(I), parameterField.PromptText, myList)
                                 myList = Nothing
                             Else
 
                                 sValorPorDefeito = CalculaValorPorDefeito(oIni.Ler(parameterField.Name, "ValorPorDefeito"))
                                 sLista = oIni.Ler(parameterField.Name, "Lista")
-                                frmMapa.CriarCampos(myParametros(I), parameterField.PromptText.ToString, FrmMapaPedidos.TipoCampo.tx_TextBox, sValorPorDefeito, "", sLista, "")
+                                frmMapa.CriarCampos(myParametros(I), parameterField.PromptText, FrmMapaPedidos.TipoCampo.tx_TextBox, sValorPorDefeito, "", sLista, "")
                             End If
                         End If
                     End If
@@ -621,7 +621,7 @@ Public Class Cristal2013
             Return True
 
         Catch ex As Exception
-            MsgBox("Não foi possivel ligar o mapa a base de dados !" & vbCrLf & ex.Message.ToString, MsgBoxStyle.Critical, "Erro")
+            MsgBox("Não foi possivel ligar o mapa a base de dados !" & vbCrLf & ex.Message, MsgBoxStyle.Critical, "Erro")
             Return False
         End Try
     End Function
@@ -649,7 +649,7 @@ Public Class Cristal2013
             Next
             IAcessoDados = Nothing
         Catch ex As Exception
-            MsgBox(ex.Message.ToString)
+            MsgBox(ex.Message)
             Return oLista
         End Try
 
@@ -661,7 +661,7 @@ Public Class Cristal2013
         ' With no parameters this gives an empty array, and ConstroiJanela creates no fields.
         ReDim myParametros(myMapa.ParameterFields.Count - 1)
         For Each parameterField In myMapa.ParameterFields
-            myParametros(I) = parameterField.Name.ToString
+            myParametros(I) = parameterField.Name
             I = I + 1
         Next
         ' Array.Sort compares whole names, so the two-digit prefix sets the order of the
@@ -681,11 +681,11 @@ Public Class Cristal2013
             If myMapa.SummaryInfo.ReportTitle Is Nothing Then
                 frmVisua.Text = ""
             Else
-                frmVisua.Text = myMapa.SummaryInfo.ReportTitle.ToString
+                frmVisua.Text = myMapa.SummaryInfo.ReportTitle
             End If
             frmVisua.Show()
         Catch ex As Exception
-            MsgBox("Erro ao visualizar o mapa !" & vbCrLf & ex.Message.ToString, MsgBoxStyle.Critical)
+            MsgBox("Erro ao visualizar o mapa !" & vbCrLf & ex.Message, MsgBoxStyle.Critical)
             Return False
         End Try
         Return True
@@ -712,7 +712,7 @@ Public Class Cristal2013
             End If
             Return False
         Catch ex As Exception
-            MsgBox("Erro ao exportar o mapa !" & vbCrLf & ex.Message.ToString, MsgBoxStyle.Critical, "Erro")
+            MsgBox("Erro ao exportar o mapa !" & vbCrLf & ex.Message, MsgBoxStyle.Critical, "Erro")
             Return False
         End Try
 
@@ -742,7 +742,7 @@ Public Class Cristal2013
             Return False
 
         Catch ex As Exception
-            MsgBox("Erro ao exportar o mapa !" & vbCrLf & ex.Message.ToString, MsgBoxStyle.Critical, "Erro")
+            MsgBox("Erro ao exportar o mapa !" & vbCrLf & ex.Message, MsgBoxStyle.Critical, "Erro")
             Return False
         End Try
     End Function
@@ -762,7 +762,7 @@ Public Class Cristal2013
 
 
         Catch ex As Exception
-            MsgBox("Erro ao imprimir o mapa !" & vbCrLf & ex.Message.ToString, MsgBoxStyle.Critical)
+            MsgBox("Erro ao imprimir o mapa !" & vbCrLf & ex.Message, MsgBoxStyle.Critical)
             Return False
         End Try
     End Function
@@ -788,7 +788,7 @@ Public Class Cristal2013
                 Return False
             End If
         Catch ex As Exception
-            MsgBox("Erro ao exportar o mapa !" & vbCrLf & ex.Message.ToString, MsgBoxStyle.Critical)
+            MsgBox("Erro ao exportar o mapa !" & vbCrLf & ex.Message, MsgBoxStyle.Critical)
             Return False
         End Try
     End Function

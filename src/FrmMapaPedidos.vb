@@ -106,7 +106,7 @@ Public Class FrmMapaPedidos
             LinhaNumero += 1
             Return True
         Catch ex As Exception
-            MsgBox(ex.Message.ToString, MsgBoxStyle.Critical, "Emissor de Mapas")
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "Emissor de Mapas")
             Return False
         End Try
     End Function
@@ -138,7 +138,7 @@ Public Class FrmMapaPedidos
             End Select
             Return True
         Catch ex As Exception
-            MsgBox(ex.Message.ToString, MsgBoxStyle.Critical, "Emissor de Mapas")
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "Emissor de Mapas")
             Return False
         End Try
     End Function
@@ -215,7 +215,7 @@ Public Class FrmMapaPedidos
             End Select
             Return True
         Catch ex As Exception
-            MsgBox(ex.Message.ToString, MsgBoxStyle.Critical, "Emissor de Mapas")
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "Emissor de Mapas")
             Return False
         End Try
     End Function
@@ -268,7 +268,7 @@ Public Class FrmMapaPedidos
             End Select
             Return True
         Catch ex As Exception
-            MsgBox(ex.Message.ToString, MsgBoxStyle.Critical, "Emissor de Mapas")
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "Emissor de Mapas")
             Return False
         End Try
     End Function
@@ -294,7 +294,7 @@ Public Class FrmMapaPedidos
             End Select
             Return True
         Catch ex As Exception
-            MsgBox(ex.Message.ToString, MsgBoxStyle.Critical, "Emissor de Mapas")
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "Emissor de Mapas")
             Return False
         End Try
     End Function

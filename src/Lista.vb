@@ -46,7 +46,7 @@ Public Class Lista
         oFrm.ShowDialog()
         ' Takes the grid's current record after the dialog closes, however it was closed. This
         ' may be Nothing when no row is current.
-        myRecord = CType(oFrm.ListaGrid.Table, Syncfusion.Grouping.Table).CurrentRecord
+        myRecord = oFrm.ListaGrid.Table.CurrentRecord
         ' The form is released, so each display needs a new Lista_Prepara.
         oFrm = Nothing
         Return myRecord

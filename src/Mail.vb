@@ -76,7 +76,7 @@ Public Class Mail
             myNumeroErro = Err.Number
             myErro = ex.Message
             RaiseEvent Erro(myNumeroErro, myErro)
-            MsgBox(ex.Message.ToString)
+            MsgBox(ex.Message)
             Enviar = False
             Exit Function
         End Try
@@ -114,13 +114,13 @@ Public Class Mail
             If sPara.Trim > "" Then
                 ' The whole string is added at once, so it may hold several comma-separated
                 ' addresses.
-                mymsg.To.Add(sPara.ToString)
+                mymsg.To.Add(sPara)
             End If
             If sCC.Trim > "" Then
-                mymsg.CC.Add(sCC.ToString)
+                mymsg.CC.Add(sCC)
             End If
             If sBcc.Trim > "" Then
-                mymsg.Bcc.Add(sBcc.ToString)
+                mymsg.Bcc.Add(sBcc)
             End If
             If myBcc.Trim > "" Then
                 mymsg.Bcc.Add(myBcc)

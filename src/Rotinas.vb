@@ -32,13 +32,13 @@ Module Rotinas
     ''' Any value that CInt cannot convert, including Nothing, gives 0.
     ''' </summary>
     Public Function transformaEmInteiro(ByVal valor As Object) As Integer
-        Dim myResultado As String = String.Empty
+        Dim myResultado As Integer = 0
         Try
             myResultado = CInt(valor.ToString)
         Catch ex As Exception
-            myResultado = CInt(0)
+            myResultado = 0
         End Try
-        Return CInt(myResultado)
+        Return myResultado
     End Function
 
     Public Function SoAceitaNumeros(ByVal cCaracter As Char) As Boolean

@@ -46,7 +46,7 @@ Public Class Sistema
             objSQL = Nothing
             Return True
         Catch ex As Exception
-            MsgBox(ex.Message.ToString)
+            MsgBox(ex.Message)
             Return False
         End Try
     End Function

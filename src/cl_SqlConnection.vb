@@ -27,10 +27,10 @@ Public Class cl_SqlConnection
 
         If frm.Saida = -1 Then
         Else
-            ini.Escrever("SQL", "Servidor", frm.cb_Servidor.Text.ToString)
-            ini.Escrever("SQL", "Empresa", frm.cb_BaseDeDados.Text.ToString)
-            ini.Escrever("SQL", "Username", frm.campo_username.Text.ToString)
-            ini.Escrever("SQL", "Password", Base.Encripta(frm.campo_password.Text.ToString))
+            ini.Escrever("SQL", "Servidor", frm.cb_Servidor.Text)
+            ini.Escrever("SQL", "Empresa", frm.cb_BaseDeDados.Text)
+            ini.Escrever("SQL", "Username", frm.campo_username.Text)
+            ini.Escrever("SQL", "Password", Base.Encripta(frm.campo_password.Text))
 
         End If
 
