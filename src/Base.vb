@@ -107,7 +107,6 @@ Public Class Base
     ''' <param name="FicheiroIni">Fixeiro de Configurao(Ini)</param>
     ''' <returns>Retorna uma string com a connectionstring</returns>
     Public Function ConnectionString_Get(ByVal FicheiroIni As String) As String
-        Dim sRet As String = String.Empty
         Dim sServidor As String = String.Empty
         Dim sEmpresa As String = String.Empty
         Dim sUser As String = String.Empty
@@ -179,7 +178,6 @@ Public Class Base
 
         If sSqlServer = "" Or sSqlUser = "" Or sSqlPassword = "" Or sDatabase = "" Then Throw New Exception("Erro no preenchimento da configuração de ligação ao SQL")
 
-        Dim Base As New AcessoDados
         myConnectionString = ConstruirConnectionString(sSqlServer, sSqlUser, sSqlPassword, sDatabase)
         SqlServer = sSqlServer
         SqlUser = sSqlUser
@@ -233,7 +231,6 @@ Public Class Base
                                                ByVal sUser As String, _
                                                ByVal sPassword As String, _
                                                ByVal sEmpresa As String) As String
-        Dim sRet As String = String.Empty
         Return "Data Source=" & sServidor.Trim _
                 & ";Initial Catalog=" & sEmpresa.Trim _
                 & ";persist security info=True; Application Name=" & My.Application.Info.ProductName _

@@ -59,8 +59,6 @@ Public Class Cristal
     Private Function Excell() As Boolean
         Dim lExcell As New ExportOptions
 
-        Dim lExcelOptions As New ExcelFormatOptions
-
         Dim lDiskONotions As New DiskFileDestinationOptions
 
         lExcell.ExportFormatType = ExportFormatType.Excel

@@ -338,9 +338,7 @@ Public Class Cristal2013
                 Case "DATAHOJE"
                     CalculaValorPorDefeito = FormatDateTime(Date.Now, DateFormat.ShortDate)
                 Case "ANO"
-                    Dim iAno As Integer
-                    iAno = Now.Year
-                    CalculaValorPorDefeito = iAno.ToString
+                    CalculaValorPorDefeito = Now.Year.ToString
                 Case Else
                     Dim dt As DataTable
                     Dim IAcessoDados As New AcessoDados
@@ -371,27 +369,20 @@ Public Class Cristal2013
         End If
         Dim dData As DateTime
         dData = Now.Date
-        Dim dImicio As DateTime
-        dImicio = Now.Date
 
         Dim sValorPorDefeito As String = String.Empty
         Dim sValorPorDefeitoAte As String = String.Empty
         Dim sLista As String = String.Empty
         Dim sLista1 As String = String.Empty
         Dim parameterField As ParameterField
-        Dim iNParametro As Integer = 0
 
         Dim iNordem As Integer
-        Dim iA As Integer = 0
-        Dim mySqlParametro As String
-        Dim sDescricao As String
 
         Dim oIni As New ini
         ' The ini file uses one section per parameter name. It is read for the keys
         ' ValorPorDefeito, ValorPorDefeito1, Lista and Lista1.
         oIni.FicheiroIni = myPercursoMapa & myNomeParametros
         Dim I As Integer = 0
-        mySqlParametro = String.Empty
         For I = 0 To myParametros.Count - 1
             parameterField = myMapa.ParameterFields.Find(myParametros(I), "")
             ' Every parameter name must start with two digits, because they are parsed as a

@@ -8,7 +8,6 @@ Public Class FrmMapaPedidos
     Public Conection As String
 
     Sub ClickBotoes()
-        Dim sql As String = String.Empty
         ' Filtro
         Dim lista As New Lista
         Dim rsLista As DataTable
@@ -310,12 +309,10 @@ Public Class FrmMapaPedidos
     End Sub
 
     Private Sub FrmMapaPedidos_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
-        Dim TBar As Syncfusion.Windows.Forms.Tools.GradientPanel = PainelBotoes
-        TBar.Left = 0
+        PainelBotoes.Left = 0
         ' Keeps the button panel pinned to the bottom edge at full width on every resize.
-        TBar.Top = Me.ClientSize.Height - TBar.Height
-        TBar.Width = Me.ClientSize.Width
-        TBar = Nothing
+        PainelBotoes.Top = Me.ClientSize.Height - PainelBotoes.Height
+        PainelBotoes.Width = Me.ClientSize.Width
     End Sub
 
     Enum TipoCampo

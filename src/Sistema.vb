@@ -109,7 +109,6 @@ Public Class Sistema
     Public Function GetPublicFolder() As String
         Dim ipPath As String
         Try
-            Dim PcInfo As String = String.Empty
             ' Takes the parent of the common desktop folder, e.g. "C:\Users\Public\Desktop" gives
             ' "C:\Users\Public". Returns "" on failure.
             ipPath = IO.Path.GetDirectoryName(Environment.GetFolderPath(Environment.SpecialFolder.CommonDesktopDirectory))

@@ -97,7 +97,6 @@ Public Class cl_Sage100c
         With MyIni
             .FicheiroIni = myFicheiroIni
             .Escrever(Grupo, Pw, myPercursoSage)
-            .Escrever(Grupo, Pw, myPercursoSage)
             .Escrever(Grupo, PL, myPercursoLog)
             .Escrever(Grupo, Em, myEmpresa)
             .Escrever(Grupo, Lo, myUser)

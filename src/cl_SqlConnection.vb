@@ -2,7 +2,6 @@ Public Class cl_SqlConnection
 
     Public Function Connection_Show(ByVal sFicheiroIni As String) As Boolean
 
-        Dim sRet As String = String.Empty
         Dim sServidor As String = String.Empty
         Dim sEmpresa As String = String.Empty
         Dim sUser As String = String.Empty
