@@ -59,13 +59,13 @@ Public Class Cristal
     Private Function Excell() As Boolean
         Dim lExcell As New ExportOptions
 
-        Dim lDiskONotions As New DiskFileDestinationOptions
+        Dim lDiskOptions As New DiskFileDestinationOptions
 
         lExcell.ExportFormatType = ExportFormatType.Excel
         lExcell.ExportDestinationType = ExportDestinationType.DiskFile
 
-        lDiskONotions.DiskFileName = myNomeExcel
-        lExcell.DestinationOptions = lDiskONotions
+        lDiskOptions.DiskFileName = myNomeExcel
+        lExcell.DestinationOptions = lDiskOptions
 
         myMapa.Export(lExcell)
         myMapa.Close()
@@ -140,7 +140,7 @@ Public Class Cristal
 
         Dim lPDFFormatOptions As New PdfRtfWordFormatOptions
 
-        Dim lDiskONotions As New DiskFileDestinationOptions
+        Dim lDiskOptions As New DiskFileDestinationOptions
 
         Try
             lPDFOptions.ExportFormatType = ExportFormatType.PortableDocFormat
@@ -153,8 +153,8 @@ Public Class Cristal
 
             lPDFOptions.ExportDestinationType = ExportDestinationType.DiskFile
 
-            lDiskONotions.DiskFileName = myNomePdf
-            lPDFOptions.DestinationOptions = lDiskONotions
+            lDiskOptions.DiskFileName = myNomePdf
+            lPDFOptions.DestinationOptions = lDiskOptions
 
             myMapa.Export(lPDFOptions)
 

@@ -341,9 +341,9 @@ Public Class Cristal2013
                     CalculaValorPorDefeito = Now.Year.ToString
                 Case Else
                     Dim dt As DataTable
-                    Dim IAcessoDados As New AcessoDados
-                    IAcessoDados.ConectionString = myconection
-                    dt = IAcessoDados.DataTable_Get(sValor)
+                    Dim oAcessoDados As New AcessoDados
+                    oAcessoDados.ConectionString = myconection
+                    dt = oAcessoDados.DataTable_Get(sValor)
                     If dt.Rows.Count = 0 Then Return "" Else Return dt.Rows(0).Item(0)
             End Select
         Catch ex As Exception
@@ -602,9 +602,9 @@ Public Class Cristal2013
                 crTable.SetConnection(mySqlServidor, mySqlNomeBaseDados, mySqlUser, mySqlPassword)
             Next
 
-            Dim mySubReprot As ReportDocument
-            For Each mySubReprot In myMapa.Subreports
-                For Each crTable As CrystalDecisions.Shared.IConnectionInfo In mySubReprot.DataSourceConnections
+            Dim mySubReport As ReportDocument
+            For Each mySubReport In myMapa.Subreports
+                For Each crTable As CrystalDecisions.Shared.IConnectionInfo In mySubReport.DataSourceConnections
                     crTable.SetConnection(mySqlServidor, mySqlNomeBaseDados, mySqlUser, mySqlPassword)
                 Next
             Next
@@ -626,19 +626,19 @@ Public Class Cristal2013
         Dim dt As DataTable
         Dim dr As DataRow
         Dim oLista As New List(Of String)
-        Dim IAcessoDados As New AcessoDados
-        IAcessoDados.ConectionString = myconection
+        Dim oAcessoDados As New AcessoDados
+        oAcessoDados.ConectionString = myconection
         ' The @PL@ placeholder is replaced as plain text before the call. For example "...
         ' WHERE x='@PL@'" with "12" becomes "... WHERE x='12'".
         If InStr(sValor, "@PL@") > 0 Then
             sValor = Replace(sValor, "@PL@", sParametroLivre)
         End If
         Try
-            dt = IAcessoDados.DataTable_Get(sValor)
+            dt = oAcessoDados.DataTable_Get(sValor)
             For Each dr In dt.Rows
                 oLista.Add(dr(0).ToString)
             Next
-            IAcessoDados = Nothing
+            oAcessoDados = Nothing
         Catch ex As Exception
             MsgBox(ex.Message)
             Return oLista

@@ -34,13 +34,13 @@ Public Class Mail
 
         Try
             Dim myini As ini
-            Dim [myBase] As Base
+            Dim oBase As Base
 
             RaiseEvent Progresso("Ler configurações")
 
             myini = New ini
             myini.FicheiroIni = myFicheiroIni
-            [myBase] = New Base
+            oBase = New Base
             myServidor = myini.Ler("eMail", "Servidor")
             ' Only "1" turns SSL on; any other value, or a missing key, leaves it off.
             If myini.Ler("eMail", "ssl") = "1" Then
@@ -59,7 +59,7 @@ Public Class Mail
                 ' The password is stored encrypted and is decrypted only when non-blank;
                 ' otherwise an empty password is sent.
                 If Pass.Trim > "" Then
-                    myPassWord = [myBase].Desencripta(Pass)
+                    myPassWord = oBase.Desencripta(Pass)
                 End If
 
             Else

@@ -52,7 +52,7 @@ Public Class Sage100C
         End If
     End Sub
 
-    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
+    Private Sub bt_Log_Click(sender As Object, e As EventArgs) Handles bt_Log.Click
         EscolheDirectoria.ShowNewFolderButton = False
         If EscolheDirectoria.ShowDialog() = Windows.Forms.DialogResult.OK Then
             tb_Log.Text = EscolheDirectoria.SelectedPath

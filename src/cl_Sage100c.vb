@@ -10,11 +10,11 @@ Public Class cl_Sage100c
     Private myPassword As String = String.Empty
     Private myFicheiroIni As String = String.Empty
     Private Const Grupo As String = "Api 100C"
-    Private Const Pw As String = "PercWindows"
-    Private Const PL As String = "PercLog"
-    Private Const Em As String = "Empresa"
-    Private Const Lo As String = "Login"
-    Private Const Pa As String = "Password"
+    Private Const ChavePercWindows As String = "PercWindows"
+    Private Const ChavePercLog As String = "PercLog"
+    Private Const ChaveEmpresa As String = "Empresa"
+    Private Const ChaveLogin As String = "Login"
+    Private Const ChavePassword As String = "Password"
     Public Property PercursoSage() As String
         Get
             Return myPercursoSage
@@ -70,17 +70,17 @@ Public Class cl_Sage100c
         Dim PsEncripta As String = String.Empty
         With MyIni
             .FicheiroIni = myFicheiroIni
-            myPercursoSage = .Ler(Grupo, Pw)
-            myPercursoLog = .Ler(Grupo, PL)
-            myEmpresa = .Ler(Grupo, Em)
-            myUser = .Ler(Grupo, Lo)
-            PsEncripta = .Ler(Grupo, Pa)
+            myPercursoSage = .Ler(Grupo, ChavePercWindows)
+            myPercursoLog = .Ler(Grupo, ChavePercLog)
+            myEmpresa = .Ler(Grupo, ChaveEmpresa)
+            myUser = .Ler(Grupo, ChaveLogin)
+            PsEncripta = .Ler(Grupo, ChavePassword)
             ' An empty stored password is never passed to Desencripta and gives an empty
             ' Password.
             If PsEncripta.Length > 0 Then
-                Dim [MyBase] As New Geral.Base
-                myPassword = [MyBase].Desencripta(PsEncripta)
-                [MyBase] = Nothing
+                Dim oBase As New Geral.Base
+                myPassword = oBase.Desencripta(PsEncripta)
+                oBase = Nothing
             Else
                 myPassword = ""
             End If
@@ -96,18 +96,18 @@ Public Class cl_Sage100c
         Dim PsEncripta As String = String.Empty
         With MyIni
             .FicheiroIni = myFicheiroIni
-            .Escrever(Grupo, Pw, myPercursoSage)
-            .Escrever(Grupo, PL, myPercursoLog)
-            .Escrever(Grupo, Em, myEmpresa)
-            .Escrever(Grupo, Lo, myUser)
+            .Escrever(Grupo, ChavePercWindows, myPercursoSage)
+            .Escrever(Grupo, ChavePercLog, myPercursoLog)
+            .Escrever(Grupo, ChaveEmpresa, myEmpresa)
+            .Escrever(Grupo, ChaveLogin, myUser)
             ' An empty password is written as an empty value rather than encrypted, so Ler
             ' reads it back as empty.
             If myPassword.Length > 0 Then
-                Dim [MyBase] As New Geral.Base
-                PsEncripta = [MyBase].Encripta(myPassword)
-                .Escrever(Grupo, Pa, PsEncripta)
+                Dim oBase As New Geral.Base
+                PsEncripta = oBase.Encripta(myPassword)
+                .Escrever(Grupo, ChavePassword, PsEncripta)
             Else
-                .Escrever(Grupo, Pa, myPassword)
+                .Escrever(Grupo, ChavePassword, myPassword)
             End If
         End With
         Return True

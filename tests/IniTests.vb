@@ -105,7 +105,7 @@ Public Class IniTests
         Using p As New Pessoa(P.Em(Of Sage100C)(Sub(frm)
                                                     visto = P.Le(frm, "tb_Percurso", "tb_Utilizador", "tb_Password")
                                                     P.Preenche(frm, "tb_Empresa", "E9", "tb_Password", "novo")
-                                                    P.Clicar(frm, "Button1")
+                                                    P.Clicar(frm, "bt_Log")
                                                 End Sub),
                               P.Quando(Function(d) d.Text = "Browse For Folder",
                                        Sub(d)
