@@ -153,27 +153,27 @@ Public Class FrmMapaPedidos
 
     ' Saida para o ECRA
     Private Sub bt_Ecran_Click(sender As Object, e As EventArgs) Handles bt_Ecran.Click
-        ' Output codes read by the caller: 1 screen, 2 printer, 3 PDF, 4 spreadsheet, 5 document,
-        ' -1 leave. Hide keeps the form and its fields alive to be read.
-        saida = 1
+        ' The caller reads saida as the destination, -1 to leave. Hide keeps the form and its
+        ' fields alive to be read.
+        saida = Cristal2013.TipoDestino.Ecran
         Me.Hide()
     End Sub
 
     ' Saida para o EXCEL
     Private Sub bt_Excel_Click(sender As Object, e As EventArgs) Handles bt_Excel.Click
-        saida = 4
+        saida = Cristal2013.TipoDestino.Excell
         Me.Hide()
     End Sub
 
     ' Saida para a IMPRESSORA
     Private Sub bt_Impressora_Click(sender As Object, e As EventArgs) Handles bt_Impressora.Click
-        saida = 2
+        saida = Cristal2013.TipoDestino.Impressora
         Me.Hide()
     End Sub
 
     ' Saida para o PDF
     Private Sub bt_Pdf_Click(sender As Object, e As EventArgs) Handles bt_Pdf.Click
-        saida = 3
+        saida = Cristal2013.TipoDestino.Pdf
         Me.Hide()
     End Sub
 
@@ -185,7 +185,7 @@ Public Class FrmMapaPedidos
 
     ' Saida para o WORD
     Private Sub bt_Word_Click(sender As Object, e As EventArgs) Handles bt_Word.Click
-        saida = 5
+        saida = Cristal2013.TipoDestino.Word
         Me.Hide()
     End Sub
 
@@ -252,7 +252,7 @@ Public Class FrmMapaPedidos
 
         Try
             dt.Name = "dt_" & sTitulo
-            dt.Top = LinhaNumero * 30
+            dt.Top = LinhaNumero * AlturaEntreCampos
             dt.Format = DateTimePickerFormat.Short
             dt.Text = sTexto
             dt.Width = txt_width
@@ -279,7 +279,7 @@ Public Class FrmMapaPedidos
 
         Try
             tb.Name = "tb_" & sTitulo
-            tb.Top = LinhaNumero * 30
+            tb.Top = LinhaNumero * AlturaEntreCampos
             tb.Width = txt_width
             tb.Text = sTexto
             tb.BorderStyle = BorderStyle.Fixed3D

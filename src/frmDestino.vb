@@ -1,32 +1,32 @@
 ''' <summary>
-''' Asks where a report goes. saida takes the numbers of Cristal2013.TipoDestino: 1 screen,
-''' 2 printer, 3 PDF, 4 Excel, 5 Word; -1 when it is left without a choice.
+''' Asks where a report goes. saida takes the numbers of Cristal2013.TipoDestino; -1 when it
+''' is left without a choice.
 ''' </summary>
 Public Class frmDestino
     Public saida As Integer = -1
 
     Private Sub bt_Ecran_Click(sender As Object, e As EventArgs) Handles bt_Ecran.Click
-        saida = 1
+        saida = Cristal2013.TipoDestino.Ecran
         Me.Close()
     End Sub
 
     Private Sub bt_Impressora_Click(sender As Object, e As EventArgs) Handles bt_Impressora.Click
-        saida = 2
+        saida = Cristal2013.TipoDestino.Impressora
         Me.Close()
     End Sub
 
     Private Sub bt_Pdf_Click(sender As Object, e As EventArgs) Handles bt_Pdf.Click
-        saida = 3
+        saida = Cristal2013.TipoDestino.Pdf
         Me.Close()
     End Sub
 
     Private Sub bt_Excel_Click(sender As Object, e As EventArgs) Handles bt_Excel.Click
-        saida = 4
+        saida = Cristal2013.TipoDestino.Excell
         Me.Close()
     End Sub
 
     Private Sub bt_Word_Click(sender As Object, e As EventArgs) Handles bt_Word.Click
-        saida = 5
+        saida = Cristal2013.TipoDestino.Word
         Me.Close()
     End Sub
 
