@@ -83,7 +83,7 @@ Public Class Mail
 
         Try
             Dim oMailClient As New SmtpClient
-            Dim mymsg As New MailMessage
+            Dim mymsg As MailMessage
 
             RaiseEvent Progresso("Ligar ao servidor")
 
